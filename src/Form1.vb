@@ -57,6 +57,8 @@ Public Class Form1
                 Next
 
                 For Each iEntry In zip
+                    ' The ZipFile's Encryption reaches only entries added later, so each entry takes it.
+                    iEntry.Encryption = zip.Encryption
                     iEntry.Password = TextPW1.Text
                 Next
 
