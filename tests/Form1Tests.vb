@@ -180,14 +180,15 @@ Public Class Form1Tests
     Public Sub SettingsAreSavedAndComeBack()
         Form.chkMailer.Checked = True
         Form.cmbPWLevel.SelectedIndex = 1
-        Form.txtPWPreset.Text = "Saved"
+        Dim preset As String = Path.GetFileName(Folder)
+        Form.txtPWPreset.Text = preset
         SetZipPW.My.MySettings.Default.Reload()
 
         Using again As New SetZipPW.Form1
             again.Show()
             Assert.True(again.chkMailer.Checked)
             Assert.Equal(1, again.cmbPWLevel.SelectedIndex)
-            Assert.Equal("Saved", again.txtPWPreset.Text)
+            Assert.Equal(preset, again.txtPWPreset.Text)
         End Using
     End Sub
 
