@@ -173,7 +173,9 @@ Public Class Form1Tests
         Execute()
 
         Assert.Equal({"処理するファイルが指定されていません", "処理対象外のファイルが指定されています", "パスワードが指定されていません"}, Messages)
-        Assert.False(Ionic.Zip.ZipFile.Read(file).Entries.Any(Function(entry) entry.UsesEncryption))
+        Using zip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(file)
+            Assert.False(zip.Entries.Any(Function(entry) entry.UsesEncryption))
+        End Using
     End Sub
 
     <Fact>
