@@ -108,6 +108,7 @@ Public Class Form1
 
             Catch ex As Exception
                 MsgBox("ファイルの処理に失敗しました" & vbCrLf & Err.Description, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "終了")
+                .Quit()
             End Try
 
         End With
@@ -146,6 +147,7 @@ Public Class Form1
 
             Catch ex As Exception
                 MsgBox("ファイルの処理に失敗しました" & vbCrLf & Err.Description, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "終了")
+                .Quit()
             End Try
 
         End With
@@ -300,6 +302,7 @@ Public Class Form1
         strSetFName = Replace(strSetFName, "=", "%3D")
         strSetFName = Replace(strSetFName, "?", "%3F")
         strSetFName = Replace(strSetFName, ",", "%2C")
+        strSetFName = Replace(strSetFName, "#", "%23")
 
         Process.Start("mailto:?subject=ファイル送付のご案内&body=ファイル【" & strSetFName & "】をお送りします。%0D%0A" & "パスワードは別送します。%0D%0A")
 
@@ -324,12 +327,14 @@ Public Class Form1
         strMailBody = Replace(strMailBody, "=", "%3D")
         strMailBody = Replace(strMailBody, "?", "%3F")
         strMailBody = Replace(strMailBody, ",", "%2C")
+        strMailBody = Replace(strMailBody, "#", "%23")
 
         strMailExPass = Replace(strMailExPass, "%", "%25")
         strMailExPass = Replace(strMailExPass, "&", "%26")
         strMailExPass = Replace(strMailExPass, "=", "%3D")
         strMailExPass = Replace(strMailExPass, "?", "%3F")
         strMailExPass = Replace(strMailExPass, ",", "%2C")
+        strMailExPass = Replace(strMailExPass, "#", "%23")
 
         If strFileType = ".zip" Then
             Process.Start("mailto:?subject=パスワード送付のご案内&body=" & strMailBody & "%0D%0A")

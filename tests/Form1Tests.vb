@@ -229,12 +229,12 @@ Public Class Form1Tests
     <Fact>
     Public Sub MailDraftsCarryTheEscapedFileNameAndPassword()
         Form.chkMailer.Checked = True
-        Drop(MakeZip("a&b%c.zip"))
-        Form.TextPW1.Text = "p&w%1"
+        Drop(MakeZip("a&b%c#.zip"))
+        Form.TextPW1.Text = "p&w%1#"
         Execute()
 
-        Assert.Equal({"mailto:?subject=ファイル送付のご案内&body=ファイル【a%26b%25c.zip】をお送りします。%0D%0Aパスワードは別送します。%0D%0A",
-                      "mailto:?subject=パスワード送付のご案内&body=別送しましたファイルのパスワードは【p%26w%251】です。%0D%0A"}, Drafts())
+        Assert.Equal({"mailto:?subject=ファイル送付のご案内&body=ファイル【a%26b%25c%23.zip】をお送りします。%0D%0Aパスワードは別送します。%0D%0A",
+                      "mailto:?subject=パスワード送付のご案内&body=別送しましたファイルのパスワードは【p%26w%251%23】です。%0D%0A"}, Drafts())
     End Sub
 
     <Fact>
@@ -242,14 +242,14 @@ Public Class Form1Tests
         Form.chkMailer.Checked = True
         Drop(MakeFile("Book.xls"))
         Form.TextPW1.Text = "r"
-        Form.TextPW2.Text = "w=1"
+        Form.TextPW2.Text = "w=#1"
         Execute()
         Form.TextPW2.Text = ""
         Execute()
 
         Dim sent As String() = Drafts()
         Assert.Equal(4, sent.Length)
-        Assert.EndsWith("読み取りパスワードは【r】です。%0D%0A書き出しパスワードは【w%3D1】です。%0D%0A", sent(1))
+        Assert.EndsWith("読み取りパスワードは【r】です。%0D%0A書き出しパスワードは【w%3D%231】です。%0D%0A", sent(1))
         Assert.EndsWith("書き出しパスワードは設定していません。%0D%0A", sent(3))
     End Sub
 End Class
